@@ -1,0 +1,78 @@
+Imports System.Reflection
+Imports System.Threading
+
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>Drives the program's own form as a user would: its buttons, its pages, its message boxes.</summary>
+Module Ui
+    ''' <summary>Creates the form as Sub Main does and shows it, so Main_Load reads config.ini.</summary>
+    Function Start() As Tiger_Install.Main
+        Dim f As New Tiger_Install.Main()
+        f.Show()
+        Application.DoEvents()
+        Return f
+    End Function
+
+    ''' <summary>Clicks the button with this text, wherever it stands on the form.</summary>
+    Sub Press(ByVal parent As Control, ByVal text As String)
+        For Each c As Control In parent.Controls
+            If TypeOf c Is Button AndAlso c.Text = text Then
+                DirectCast(c, Button).PerformClick()
+                Application.DoEvents()
+                Return
+            End If
+            If c.HasChildren Then Press(c, text)
+        Next
+    End Sub
+
+    Function Member(ByVal o As Object, ByVal name As String) As Object
+        Return o.GetType().GetField(name, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance).GetValue(o)
+    End Function
+
+    ''' <summary>Keeps the form's messages flowing until the condition holds.</summary>
+    Sub WaitFor(ByVal condition As Func(Of Boolean), Optional ByVal seconds As Integer = 60)
+        Dim limit As Date = Date.Now.AddSeconds(seconds)
+        While Not condition()
+            If Date.Now > limit Then Throw New TimeoutException()
+            Application.DoEvents()
+            Thread.Sleep(20)
+        End While
+    End Sub
+End Module
+
+''' <summary>Answers each message box that comes up, on any thread, with the next answer given; records its text.</summary>
+Class Answers
+    Implements IDisposable
+    Public ReadOnly Seen As New List(Of String)
+    Private ReadOnly queue As Queue(Of DialogResult)
+    Private ReadOnly done As New HashSet(Of Form)
+    Private running As Boolean = True
+
+    Sub New(ByVal ParamArray answers() As DialogResult)
+        queue = New Queue(Of DialogResult)(answers)
+        Dim t As New Thread(AddressOf Watch) With {.IsBackground = True}
+        t.Start()
+    End Sub
+
+    Private Sub Watch()
+        While running
+            Try
+                For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
+                    If f.GetType().Name = "MessageBoxForm" AndAlso f.Visible AndAlso done.Add(f) Then
+                        SyncLock Seen
+                            Seen.Add(CStr(Member(f, "msgbox_text")))
+                        End SyncLock
+                        Dim answer As DialogResult = If(queue.Count > 0, queue.Dequeue(), DialogResult.OK)
+                        f.BeginInvoke(Sub() f.DialogResult = answer)
+                    End If
+                Next
+            Catch ex As InvalidOperationException
+            End Try
+            Thread.Sleep(20)
+        End While
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        running = False
+    End Sub
+End Class
