@@ -1,10 +1,8 @@
 ''' <summary>Jobs 5 and 6: the wizard opens on Intro, moves through its pages, and stores the download folder.</summary>
 Public Class StartTests
-    Private Shared ReadOnly Config As String = Path.Combine(Application.StartupPath, "config.ini")
-
     <Fact>
     Public Sub OpensOnIntroAndMovesThroughPages()
-        File.WriteAllText(Config, "tempfolder|" & Path.GetTempPath() & vbLf & "bcppath|" & vbLf & "dblatest|TigerSchema.sql" & vbLf)
+        Ui.Config(Path.GetTempPath())
         Dim f = Ui.Start()
         Assert.Equal("TigerSchema.sql", f.vars("dblatest"))
         Assert.True(f.Intro.Visible)
@@ -22,7 +20,7 @@ Public Class StartTests
 
     <Fact>
     Public Sub NextStoresTheDownloadFolder()
-        File.WriteAllText(Config, "tempfolder|/no/such/folder" & vbLf & "bcppath|" & vbLf & "dblatest|TigerSchema.sql" & vbLf)
+        Ui.Config("/no/such/folder")
         Dim folder As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "tiger-start")).FullName
         Dim f = Ui.Start()
         Ui.Press(f, "Next >")
@@ -33,7 +31,7 @@ Public Class StartTests
         f.Wizard1.NextEnabled = True
         Ui.Press(f, "Next >")
         Assert.True(f.Download.Visible)
-        Assert.Contains("tempfolder|" & folder, File.ReadAllLines(Config))
+        Assert.Contains("tempfolder|" & folder, File.ReadAllLines(Path.Combine(Application.StartupPath, "config.ini")))
         Assert.EndsWith("\", CStr(Ui.Member(f, "TempFolder")))
         f.Close()
         ' The next visit shows the stored folder again.

@@ -5,6 +5,17 @@ Imports System.Threading
 
 ''' <summary>Drives the program's own form as a user would: its buttons, its pages, its message boxes.</summary>
 Module Ui
+    ''' <summary>The test's output folder, which holds the program's files; under the test host the program's own folder is elsewhere.</summary>
+    Friend ReadOnly Bin As String = AppDomain.CurrentDomain.BaseDirectory
+
+    ''' <summary>Writes config.ini beside the program, with the scripts it runs.</summary>
+    Sub Config(ByVal tempfolder As String, Optional ByVal bcppath As String = "")
+        For Each name In {"TigerSchema.sql", "indices.txt", "MySQL.txt"}
+            If File.Exists(Path.Combine(Bin, name)) Then File.Copy(Path.Combine(Bin, name), Path.Combine(Application.StartupPath, name), True)
+        Next
+        File.WriteAllText(Path.Combine(Application.StartupPath, "config.ini"), "tempfolder|" & tempfolder & vbLf & "bcppath|" & bcppath & vbLf & "dblatest|TigerSchema.sql" & vbLf)
+    End Sub
+
     ''' <summary>Creates the form as Sub Main does and shows it, so Main_Load reads config.ini.</summary>
     Function Start() As Tiger_Install.Main
         Dim f As New Tiger_Install.Main()
