@@ -93,7 +93,7 @@ Public Class Main
             Dim rxfiles As String = "<a href=""(?'url'tgr(?'code'\d{5}).zip)"">"
             ' This loop will iterate the list and populate the downloads folder
             pbState.Maximum = matches.Count
-            pb.Value = 0
+            pbState.Value = 0
             For Each match As System.Text.RegularExpressions.Match In matches
                 Dim statefiles As String = ""
 
@@ -665,8 +665,8 @@ Public Class Main
     End Sub
     Dim fipsThread As System.Threading.Thread
     Private Sub btnFIPSparse_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnFIPSparse.Click
-        Dim dlparse As New System.Threading.Thread(New System.Threading.ThreadStart(AddressOf FipsDLandParse))
-        dlparse.Start()
+        fipsThread = New System.Threading.Thread(New System.Threading.ThreadStart(AddressOf FipsDLandParse))
+        fipsThread.Start()
     End Sub
 
 
@@ -697,10 +697,8 @@ Public Class Main
             MsgBox(ex.Message)
         End Try
         lblFIPSparse.Text = "Parsing FIPS Data"
-        ' FileMode.Create truncates, so each run replaces the output. The name differs from
-        ' fips.txt used by the loader and the MySQL script only in case, which the Windows file
-        ' system ignores.
-        Dim fipsfs As New FileStream(TempFolder & "FIPS.txt", FileMode.Create)
+        ' FileMode.Create truncates, so each run replaces the output.
+        Dim fipsfs As New FileStream(TempFolder & "fips.txt", FileMode.Create)
         Dim fipsst As New StreamWriter(fipsfs)
         ' The input name is fixed and must match the text file extracted from fips.zip.
         Dim fipsin As New StreamReader(New FileStream(TempFolder & "AllFIPS55_20050215.txt", FileMode.Open))
