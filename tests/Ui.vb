@@ -56,7 +56,7 @@ Class Answers
     Implements IDisposable
     Public ReadOnly Seen As New List(Of String)
     Private ReadOnly queue As Queue(Of DialogResult)
-    Private ReadOnly done As New HashSet(Of Form)
+    Private ReadOnly given As New Dictionary(Of Form, DialogResult)
     Private running As Boolean = True
 
     Sub New(ByVal ParamArray answers() As DialogResult)
@@ -65,21 +65,25 @@ Class Answers
         t.Start()
     End Sub
 
+    ''' <summary>Gives each box its answer until it closes: a box that is not modal yet ignores it.</summary>
     Private Sub Watch()
         While running
             Try
                 For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
-                    If f.GetType().Name = "MessageBoxForm" AndAlso f.Visible AndAlso done.Add(f) Then
-                        SyncLock Seen
-                            Seen.Add(CStr(Member(f, "msgbox_text")))
-                        End SyncLock
-                        Dim answer As DialogResult = If(queue.Count > 0, queue.Dequeue(), DialogResult.OK)
+                    If f.GetType().Name = "MessageBoxForm" AndAlso f.Visible Then
+                        If Not given.ContainsKey(f) Then
+                            SyncLock Seen
+                                Seen.Add(CStr(Member(f, "msgbox_text")))
+                            End SyncLock
+                            given(f) = If(queue.Count > 0, queue.Dequeue(), DialogResult.OK)
+                        End If
+                        Dim answer As DialogResult = given(f)
                         f.BeginInvoke(Sub() f.DialogResult = answer)
                     End If
                 Next
             Catch ex As InvalidOperationException
             End Try
-            Thread.Sleep(20)
+            Thread.Sleep(50)
         End While
     End Sub
 
