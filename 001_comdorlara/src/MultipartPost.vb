@@ -103,6 +103,7 @@ Public Class MultipartPost
         For i = 0 To files.Count - 1
             'Add first bit per file
             requestStream.Write(extraStuff(i, 0), 0, extraStuff(i, 0).Length)
+            progress += extraStuff(i, 0).Length
 
             'Add file contents
             Dim buffer As Byte() = New Byte(CInt(Math.Min(DefaultCopyBufferLength, length))) {}
@@ -176,6 +177,7 @@ Public Class MultipartPost
         For i = 0 To files.Count - 1
             'Add first bit per file
             requestStream.Write(extraStuff(i, 0), 0, extraStuff(i, 0).Length)
+            progress += extraStuff(i, 0).Length
 
             'Add file contents
             Dim buffer As Byte() = New Byte(CInt(Math.Min(DefaultCopyBufferLength, length))) {}
