@@ -33,7 +33,7 @@ Public Class CensusTests
         probe.Stop()
         Dim server As New Thread(Sub() CensusServer.CensusServer.Main({Site, CStr(port)})) With {.IsBackground = True}
         server.Start()
-        WebRequest.DefaultWebProxy = New WebProxy("http://127.0.0.1:" & port)
+        WebRequest.DefaultWebProxy = New WebProxy("http://127.0.0.1:" & port, True)
     End Sub
 
     Private Shared Function NewFolder(ByVal name As String) As String
