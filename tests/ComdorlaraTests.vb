@@ -37,6 +37,7 @@ Public Class ComdorlaraTests
                                   context.Request.InputStream.CopyTo(body)
                                   Dim length As Long = context.Request.ContentLength64
                                   context.Response.ContentLength64 = 2
+                                  context.Response.KeepAlive = False
                                   context.Response.OutputStream.Write(Encoding.ASCII.GetBytes("ok"), 0, 2)
                                   context.Response.Close()
                                   listener.Stop()

@@ -8,34 +8,23 @@ Public NotInheritable Class SqlHelper
     End Sub
 
     Public Shared Function ExecuteScalar(ByVal connectionString As String, ByVal commandType As CommandType, ByVal commandText As String) As Object
-        Using cmd As MySqlCommand = Open(connectionString, commandType, commandText)
-            Try
-                Return cmd.ExecuteScalar()
-            Finally
-                cmd.Connection.Close()
-            End Try
-        End Using
+        Return Execute(connectionString, commandType, commandText, Function(cmd) cmd.ExecuteScalar())
     End Function
 
     Public Shared Function ExecuteNonQuery(ByVal connectionString As String, ByVal commandType As CommandType, ByVal commandText As String) As Integer
-        Using cmd As MySqlCommand = Open(connectionString, commandType, commandText)
-            Try
-                Return cmd.ExecuteNonQuery()
-            Finally
-                cmd.Connection.Close()
-            End Try
-        End Using
+        Return Execute(connectionString, commandType, commandText, Function(cmd) cmd.ExecuteNonQuery())
     End Function
 
     ''' <summary>
     ''' The SQL Server connection string is handed on as it is, less Trusted_Connection, which
     ''' MySqlConnector does not take.
     ''' </summary>
-    Private Shared Function Open(ByVal connectionString As String, ByVal commandType As CommandType, ByVal commandText As String) As MySqlCommand
+    Private Shared Function Execute(Of T)(ByVal connectionString As String, ByVal commandType As CommandType, ByVal commandText As String, ByVal run As Func(Of MySqlCommand, T)) As T
         Dim builder As New DbConnectionStringBuilder With {.ConnectionString = connectionString}
         builder.Remove("Trusted_Connection")
-        Dim conn As New MySqlConnection(builder.ConnectionString)
-        conn.Open()
-        Return New MySqlCommand(commandText, conn) With {.CommandType = commandType}
+        Using conn As New MySqlConnection(builder.ConnectionString), cmd As New MySqlCommand(commandText, conn) With {.CommandType = commandType}
+            conn.Open()
+            Return run(cmd)
+        End Using
     End Function
 End Class
