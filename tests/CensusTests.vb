@@ -27,10 +27,7 @@ Public Class CensusTests
         Zip("geonames.usgs.gov/fips55/All_fips55.zip", "AllFIPS55_20050215.txt",
             Fixed(111, 0, "AL", 2, "00124", 7, "01", 13, "C1", 15, "Abbeville city", 67, "A", 70, "2005", 102, "36310"),
             Fixed(111, 0, "AL", 2, "00125", 7, "01", 13, "C1", 15, "No Zip town", 67, "A", 70, "2005"))
-        Dim probe As New Sockets.TcpListener(IPAddress.Loopback, 0)
-        probe.Start()
-        Dim port As Integer = CType(probe.LocalEndpoint, IPEndPoint).Port
-        probe.Stop()
+        Dim port As Integer = Ui.FreePort()
         Dim server As New Thread(Sub() CensusServer.CensusServer.Main({Site, CStr(port)})) With {.IsBackground = True}
         server.Start()
         WebRequest.DefaultWebProxy = New WebProxy("http://127.0.0.1:" & port, True)

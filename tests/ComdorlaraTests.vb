@@ -24,10 +24,7 @@ Public Class ComdorlaraTests
 
     ''' <summary>Starts a listener on loopback that records one request and answers "ok".</summary>
     Private Shared Function Receive(ByRef url As String) As Task(Of Tuple(Of Long, Byte()))
-        Dim probe As New Sockets.TcpListener(IPAddress.Loopback, 0)
-        probe.Start()
-        url = "http://127.0.0.1:" & CType(probe.LocalEndpoint, IPEndPoint).Port & "/upload/"
-        probe.Stop()
+        url = "http://127.0.0.1:" & Ui.FreePort() & "/upload/"
         Dim listener As New HttpListener()
         listener.Prefixes.Add(url)
         listener.Start()
