@@ -78,6 +78,21 @@ Public Class ComdorlaraTests
     End Sub
 
     <Fact>
+    Public Sub FieldsWithoutFilesArriveAsTyped()
+        For Each withResponse In {False, True}
+            Dim url As String = Nothing
+            Dim received = Receive(url)
+            Dim post As New MultipartPost(url)
+            post.addField("Zürich", "city")
+            If withResponse Then post.PostResponse().Close() Else post.Post()
+            Dim body As String = Encoding.UTF8.GetString(received.Result.Item2)
+            Dim boundary As String = body.Split({vbCrLf}, StringSplitOptions.None)(0)
+            Assert.Equal(boundary & vbCrLf & "Content-Disposition: form-data; name=""city""" & vbCrLf & vbCrLf & "Zürich" & vbCrLf & boundary & "--", body)
+            Assert.Equal(received.Result.Item1, received.Result.Item2.Length)
+        Next
+    End Sub
+
+    <Fact>
     Public Sub PostResponseReturnsTheResponseToTheSameBody()
         Dim url As String = Nothing
         Dim received = Receive(url)

@@ -18,18 +18,21 @@ Public Class INItoHashtable
         Dim stream As Stream = File.Open(src, FileMode.OpenOrCreate)
         Dim myFile As New StreamReader(stream)
         Dim INIht As New Hashtable
-        Do While myFile.Peek > -1
-            Strng = myFile.ReadLine
-            Strng = Trim(Strng)
-            If Len(Strng) > 2 Then
-                line = Split(Strng, delimiter)
-                If UBound(line) = 1 Then
-                    INIht.Add(Trim(line(0)), Trim(line(1)))
+        Try
+            Do While myFile.Peek > -1
+                Strng = myFile.ReadLine
+                Strng = Trim(Strng)
+                If Len(Strng) > 2 Then
+                    line = Split(Strng, delimiter)
+                    If UBound(line) = 1 Then
+                        INIht.Add(Trim(line(0)), Trim(line(1)))
+                    End If
                 End If
-            End If
-        Loop
-        myFile.Close()
-        stream.Close()
+            Loop
+        Finally
+            myFile.Close()
+            stream.Close()
+        End Try
         Return INIht
     End Function
     ''' <summary>

@@ -53,8 +53,8 @@ Public Class MultipartPost
     Public Sub Post()
 
         ' The leading CRLF ends the last file's content, because file parts are written without a
-        ' trailing line break.
-        Dim boundaryBytes As Byte() = Encoding.ASCII.GetBytes("" & ControlChars.CrLf & "--" + boundary + "--")
+        ' trailing line break. Without files, the last field already ends in CRLF.
+        Dim boundaryBytes As Byte() = Encoding.ASCII.GetBytes(If(files.Count > 0, ControlChars.CrLf, "") & "--" + boundary + "--")
 
         'DO NON FILE STUFF FIRST
         Dim NonFileFields As String = ""
@@ -63,10 +63,11 @@ Public Class MultipartPost
             ' Each field ends with CRLF, so the next "--boundary" starts on a new line.
             NonFileFields += "--" + boundary + ControlChars.CrLf + "Content-Disposition: form-data; name=""" + fields.GetKey(i) + """" + ControlChars.CrLf + ControlChars.CrLf + fields(i) + ControlChars.CrLf
         Next
-        Dim NonFileBytes As Byte() = Encoding.ASCII.GetBytes(NonFileFields)
-        ' ASCII gives one byte per character, so byte counts match string lengths. File headers
-        ' and file sizes are added below; the total must equal every byte written.
+        Dim NonFileBytes As Byte() = Encoding.UTF8.GetBytes(NonFileFields)
+        ' UTF-8 may take several bytes for one character, so lengths are counted in bytes. File
+        ' headers and file sizes are added below; the total must equal every byte written.
         length = NonFileBytes.Length + boundaryBytes.Length
+        progress = 0
 
         Dim extraStuff = New Byte(files.Count - 1, 0)() {}
 
@@ -77,7 +78,7 @@ Public Class MultipartPost
             filehead = If(i > 0, ControlChars.CrLf, "") + "--" + boundary + ControlChars.CrLf + "Content-Disposition: form-data; name=""" + files.GetKey(i) + """; filename=""" + files(i) + """" + ControlChars.CrLf
             filehead += "Content-Type: " + "application/octet-stream" + ControlChars.CrLf + ControlChars.CrLf
 
-            extraStuff(i, 0) = Encoding.ASCII.GetBytes(filehead)
+            extraStuff(i, 0) = Encoding.UTF8.GetBytes(filehead)
             length += extraStuff(i, 0).Length
         Next
 
@@ -136,7 +137,7 @@ Public Class MultipartPost
     ''' </summary>
     Public Function PostResponse() As WebResponse
 
-        Dim boundaryBytes As Byte() = Encoding.ASCII.GetBytes("" & ControlChars.CrLf & "--" + boundary + "--")
+        Dim boundaryBytes As Byte() = Encoding.ASCII.GetBytes(If(files.Count > 0, ControlChars.CrLf, "") & "--" + boundary + "--")
 
         'DO NON FILE STUFF FIRST
         Dim NonFileFields As String = ""
@@ -144,8 +145,9 @@ Public Class MultipartPost
 
             NonFileFields += "--" + boundary + ControlChars.CrLf + "Content-Disposition: form-data; name=""" + fields.GetKey(i) + """" + ControlChars.CrLf + ControlChars.CrLf + fields(i) + ControlChars.CrLf
         Next
-        Dim NonFileBytes As Byte() = Encoding.ASCII.GetBytes(NonFileFields)
+        Dim NonFileBytes As Byte() = Encoding.UTF8.GetBytes(NonFileFields)
         length = NonFileBytes.Length + boundaryBytes.Length
+        progress = 0
 
         Dim extraStuff = New Byte(files.Count - 1, 0)() {}
 
@@ -154,7 +156,7 @@ Public Class MultipartPost
             filehead = If(i > 0, ControlChars.CrLf, "") + "--" + boundary + ControlChars.CrLf + "Content-Disposition: form-data; name=""" + files.GetKey(i) + """; filename=""" + files(i) + """" + ControlChars.CrLf
             filehead += "Content-Type: " + "application/octet-stream" + ControlChars.CrLf + ControlChars.CrLf
 
-            extraStuff(i, 0) = Encoding.ASCII.GetBytes(filehead)
+            extraStuff(i, 0) = Encoding.UTF8.GetBytes(filehead)
             length += extraStuff(i, 0).Length
         Next
 
