@@ -14,14 +14,17 @@ Public Class CensusTests
     Private Shared ReadOnly Rows() As String = {
         "1234567890,40100000,-73900000,40200000,-73800000,40123456,73987654,0,0,10001,100,Main,St,N,01,12,012,00061,A41",
         "1234567890,40100000,-73900000,40200000,-73800000,40123456,73987654,0,0,10002,100,Oak,St,N,01,12,001,00061,A41",
-        "1234567890,40100000,-73900000,40200000,-73800000,40123456,73987654,0,0,10002,100,Oak,St,N,01,34,002,00063,A41"}
+        "1234567890,40100000,-73900000,40200000,-73800000,40123456,73987654,0,0,10002,100,Oak,St,N,01,34,002,00063,A41",
+        "1234567890,40100000,-73900000,40200000,-73800000,40123456,73987654,0,0,10003,100,Birch,St,N,01,12,012,00061,A41",
+        "1234567890,40100000,-73900000,40200000,-73800000,40123456,73987654,0,0,10004,100,Birch,St,N,01,34,0,00063,A41"}
 
     Shared Sub New()
         Write("www.census.gov/geo/www/tiger/tiger2004se/tgr2004se.html", "<a href=""http://" & States & "AL/"">Alabama</a>" & vbLf & "<a href=""http://" & States & "DE/"">Delaware</a>")
         Write(States & "AL/index.html", "<a href=""tgr01001.zip""> <a href=""tgr01003.zip"">")
         Write(States & "DE/index.html", "<a href=""tgr10001.zip"">")
-        ' Kept: one row; not a type A record: dropped; differing address ends: two rows; no ZIP: dropped.
-        Zip(States & "AL/tgr01001.zip", "tgr01001.rt1", Rt1("Main", "10001", "", "012", ""), Rt1("Elm", "10001", "", "012", "", "B"))
+        ' Differing ZIPs: two rows; kept: one row; not a type A record: dropped; differing address
+        ' ends: two rows; no ZIP: dropped.
+        Zip(States & "AL/tgr01001.zip", "tgr01001.rt1", Rt1("Birch", "10003", "10004", "012", ""), Rt1("Main", "10001", "", "012", ""), Rt1("Elm", "10001", "", "012", "", "B"))
         Zip(States & "AL/tgr01003.zip", "tgr01003.rt1", Rt1("Oak", "10002", "10002", "001", "002"))
         Zip(States & "DE/tgr10001.zip", "tgr10001.rt1", Rt1("Pine", "", "", "012", ""))
         Zip("geonames.usgs.gov/fips55/All_fips55.zip", "AllFIPS55_20050215.txt",
@@ -143,6 +146,27 @@ Public Class CensusTests
     End Sub
 
     <Fact>
+    Public Sub FipsShowsAMissingPlaceFileAndRunsAgain()
+        Dim temp As String = NewFolder("fips")
+        File.WriteAllText(Path.Combine(temp, "fips.zip"), "not a zip")
+        Dim f = ToDbSelect(temp)
+        f.rSql.Checked = True
+        Ui.Press(f, "Next >")
+        Ui.Press(f, "Next >")
+        Using answers As New Answers()
+            Ui.Press(f, "Go")
+            WaitThread(f, "fipsThread")
+            Assert.Contains("AllFIPS55_20050215.txt", answers.Seen.Last())
+        End Using
+        Assert.NotEqual("Done", f.lblFIPSparse.Text)
+        File.Delete(Path.Combine(temp, "fips.zip"))
+        Ui.Press(f, "Go")
+        WaitThread(f, "fipsThread")
+        Assert.Equal({"AL,00124,01,C1,Abbeville city,A,2005,36310,0"}, File.ReadAllLines(Path.Combine(temp, "fips.txt")))
+        f.Close()
+    End Sub
+
+    <Fact>
     Public Sub MySqlScriptLoadsTheQuotedRows()
         Dim temp As String = NewFolder("mysql")
         Dim f = ToDbSelect(temp)
@@ -156,7 +180,7 @@ Public Class CensusTests
         Assert.Contains("'" & temp & "/fips.txt'", script)
         Dim client As New Process With {.StartInfo = New ProcessStartInfo("mariadb", "--local-infile=1 -utiger -ptiger tiger -N -e """ & script.Replace("""", "\""") & "select count(*), sum(street = 'Oak') from TIGER_01; select placename from FIPS55""") With {.UseShellExecute = False, .RedirectStandardOutput = True}}
         client.Start()
-        Assert.Equal("3" & vbTab & "2" & vbLf & "Abbeville city" & vbLf, client.StandardOutput.ReadToEnd())
+        Assert.Equal("5" & vbTab & "2" & vbLf & "Abbeville city" & vbLf, client.StandardOutput.ReadToEnd())
         Ui.Press(f, "< Back")
         Assert.True(f.dbSelect.Visible)
         Assert.False(f.rMySql.Checked)

@@ -68,10 +68,16 @@ Public Class SqlServerTests
             "1234567891,40123456,-73123456,40123000,-73123000,40123456,73987654,0,0,10002,100,Oak,Ave,,01,02,14,61,5"})
         File.WriteAllLines(Path.Combine(Folder, "fips.txt"), {"AL,00124,01,C1,Abbeville city,A,2005,36310,0"})
         Ui.Press(f, "Next >")
+        ' Cancel at the truncate question loads nothing and lets the load be started again.
+        Using answers As New Answers(DialogResult.Cancel)
+            Ui.Press(f, "Load")
+            Ui.WaitFor(Function() f.btnLoad.Enabled AndAlso f.Wizard1.NextEnabled)
+        End Using
+        Assert.Equal(0, Count("select count(*) from TIGER_01"))
         For Each truncate In {DialogResult.No, DialogResult.Yes}
             Using answers As New Answers(truncate)
                 Ui.Press(f, "Load")
-                Ui.WaitFor(Function() f.btnLoad.Enabled)
+                Ui.WaitFor(Function() f.btnLoad.Enabled AndAlso f.Wizard1.NextEnabled)
             End Using
             Assert.Equal(2, Count("select count(*) from TIGER_01 where zip3 = '100'"))
             Assert.Equal(1, Count("select count(*) from FIPS55 where placename = 'Abbeville city'"))

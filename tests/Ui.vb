@@ -16,8 +16,9 @@ Module Ui
         File.WriteAllText(Path.Combine(Application.StartupPath, "config.ini"), "tempfolder|" & tempfolder & vbLf & "bcppath|" & bcppath & vbLf & "dblatest|TigerSchema.sql" & vbLf)
     End Sub
 
-    ''' <summary>Creates the form as Sub Main does and shows it, so Main_Load reads config.ini.</summary>
+    ''' <summary>Creates the form as Sub Main does and shows it, so Main_Load reads config.ini. A worker thread that touches a control directly throws.</summary>
     Function Start() As Tiger_Install.Main
+        Control.CheckForIllegalCrossThreadCalls = True
         Dim f As New Tiger_Install.Main()
         f.Show()
         Application.DoEvents()
@@ -66,7 +67,9 @@ Class Answers
     Private ReadOnly given As New Dictionary(Of Form, DialogResult)
     Private running As Boolean = True
 
+    ''' <summary>Mono's message box, shown from a worker thread, disables the program's form from that thread, so the cross-thread check is off while boxes are answered.</summary>
     Sub New(ByVal ParamArray answers() As DialogResult)
+        Control.CheckForIllegalCrossThreadCalls = False
         queue = New Queue(Of DialogResult)(answers)
         Dim t As New Thread(AddressOf Watch) With {.IsBackground = True}
         t.Start()
@@ -96,5 +99,6 @@ Class Answers
 
     Public Sub Dispose() Implements IDisposable.Dispose
         running = False
+        Control.CheckForIllegalCrossThreadCalls = True
     End Sub
 End Class

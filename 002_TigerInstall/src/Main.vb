@@ -66,18 +66,31 @@ Public Class Main
         Return """" & value & """"
     End Function
 
+    ''' <summary>
+    ''' The worker threads change and read the form's controls only through these, which run the
+    ''' call on the thread that created the form.
+    ''' </summary>
+    Private Sub OnForm(ByVal change As MethodInvoker)
+        ' Once the window is closed there is nothing left to change.
+        If IsHandleCreated Then Invoke(change)
+    End Sub
+
+    Private Function FromForm(ByVal read As Func(Of String)) As String
+        Return Invoke(read)
+    End Function
+
 
 #Region " Download "
     Dim downThread As System.Threading.Thread
     Public Sub downloadTiger()
         Try
 
-            Wizard1.NextEnabled = False
+            OnForm(Sub() Wizard1.NextEnabled = False)
             TempFolder = vars("tempfolder").Trim
             If Not TempFolder.EndsWith("\") Then
                 TempFolder &= "\"
             End If
-            lblState.Text = "Gathering Download Locations"
+            OnForm(Sub() lblState.Text = "Gathering Download Locations")
             Dim bytes() As Byte
 
             Dim ct As Decimal = 0
@@ -92,13 +105,13 @@ Public Class Main
             ' File links are relative, so each is appended to the state page URL when downloaded.
             Dim rxfiles As String = "<a href=""(?'url'tgr(?'code'\d{5}).zip)"">"
             ' This loop will iterate the list and populate the downloads folder
-            pbState.Maximum = matches.Count
-            pbState.Value = 0
+            OnForm(Sub() pbState.Maximum = matches.Count)
+            OnForm(Sub() pbState.Value = 0)
             For Each match As System.Text.RegularExpressions.Match In matches
                 Dim statefiles As String = ""
 
                 Dim state As String = match.Groups("abbr").Value
-                lblState.Text = "State/Territory: " & state
+                OnForm(Sub() lblState.Text = "State/Territory: " & state)
                 Dim stateFolder As String = TempFolder & state & "\"
                 If Not Directory.Exists(stateFolder) Then
                     Directory.CreateDirectory(stateFolder)
@@ -106,29 +119,29 @@ Public Class Main
                 Dim uri As String = match.Groups("url").Value
                 statefiles = System.Text.Encoding.ASCII.GetString(downclient.DownloadData(uri))
                 Dim files As System.Text.RegularExpressions.MatchCollection = System.Text.RegularExpressions.Regex.Matches(statefiles, rxfiles, System.Text.RegularExpressions.RegexOptions.IgnoreCase Or System.Text.RegularExpressions.RegexOptions.Multiline)
-                pb.Maximum = files.Count
-                pb.Value = 0
+                OnForm(Sub() pb.Maximum = files.Count)
+                OnForm(Sub() pb.Value = 0)
                 For Each filematch As System.Text.RegularExpressions.Match In files
-                    lblDown.Text = filematch.Groups("url").Value
+                    OnForm(Sub() lblDown.Text = filematch.Groups("url").Value)
                     Dim downloadfile As String = stateFolder & filematch.Groups("url").Value
                     ' Files already present are not fetched again, so rerunning after an
                     ' interruption downloads only what is missing.
                     If Not File.Exists(downloadfile) Then
                         downclient.DownloadFile(uri & "/" & filematch.Groups("url").Value, downloadfile)
                     End If
-                    pb.Value += 1
+                    OnForm(Sub() pb.Value += 1)
                 Next
-                pbState.Value += 1
+                OnForm(Sub() pbState.Value += 1)
             Next
             ' Next is enabled only after every state finishes. An error leaves it off and lets the
             ' download be retried.
-            Wizard1.NextEnabled = True
+            OnForm(Sub() Wizard1.NextEnabled = True)
+            OnForm(Sub() lblState.Text = "Downloads Complete")
 
         Catch ex As Exception
             MsgBox(ex.Message)
-            Button2.Enabled = True
+            OnForm(Sub() Button2.Enabled = True)
         End Try
-        lblState.Text = "Downloads Complete"
     End Sub
 
     Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
@@ -190,42 +203,42 @@ Public Class Main
 
     Private Sub extractFiles()
         Dim statefolders() As String = Directory.GetDirectories(TempFolder)
-        pbDir.Maximum = statefolders.Length
-        pbDir.Value = 0
+        OnForm(Sub() pbDir.Maximum = statefolders.Length)
+        OnForm(Sub() pbDir.Value = 0)
         ' clean appends to cleaned.txt, so the file is created empty once per run. Re-extracting
         ' replaces earlier output instead of adding to it.
         Dim cleanPath As String = TempFolder & "cleaned.txt"
         Dim cleanfs As New FileStream(cleanPath, FileMode.Create)
         cleanfs.Close()
         For Each statefolder As String In statefolders
-            lblDir.Text = statefolder
+            OnForm(Sub() lblDir.Text = statefolder)
             Dim zipfiles() As String = Directory.GetFiles(statefolder, "*.zip")
-            pbZIP.Maximum = zipfiles.Length
-            pbZIP.Value = 0
+            OnForm(Sub() pbZIP.Maximum = zipfiles.Length)
+            OnForm(Sub() pbZIP.Value = 0)
             For Each zipfile As String In zipfiles
-                lblZIP.Text = "Extracting " & zipfile
+                OnForm(Sub() lblZIP.Text = "Extracting " & zipfile)
                 Dim fz As New ICSharpCode.SharpZipLib.Zip.FastZip
                 ' Only entries whose names match rt1 are unpacked; other record types stay in the
                 ' archive.
                 fz.ExtractZip(zipfile, statefolder, "rt1")
                 fz = Nothing
-                pbZIP.Value += 1
+                OnForm(Sub() pbZIP.Value += 1)
 
             Next
             Dim type1files() As String = Directory.GetFiles(statefolder, "*.rt1")
             For Each type1file As String In type1files
-                lblZIP.Text = "Parsing " & type1file
+                OnForm(Sub() lblZIP.Text = "Parsing " & type1file)
                 clean(type1file, cleanPath, False)
                 ' Each rt1 file is removed once appended, leaving only the zip archives, which can
                 ' be extracted again.
                 File.Delete(type1file)
             Next
-            pbDir.Value += 1
+            OnForm(Sub() pbDir.Value += 1)
         Next
-        Button3.Enabled = True
-        Wizard1.NextEnabled = True
-        lblDir.Text = "Done"
-        lblZIP.Text = "Done"
+        OnForm(Sub() Button3.Enabled = True)
+        OnForm(Sub() Wizard1.NextEnabled = True)
+        OnForm(Sub() lblDir.Text = "Done")
+        OnForm(Sub() lblZIP.Text = "Done")
 
     End Sub
 
@@ -352,7 +365,7 @@ Public Class Main
                 bcp.StartInfo.FileName = vars("bcppath").Trim
                 ' -c loads character data and -t, sets the comma field terminator. -m250000 lets
                 ' bcp continue past up to 250000 rejected rows before it gives up.
-                bcp.StartInfo.Arguments = QuoteArg(tboxDB.Text.Trim) & "..TIGER_01 in """ & datafile & """ -c -t, -S" & QuoteArg(tboxServer.Text.Trim) & " -U" & QuoteArg(tboxUser.Text.Trim) & " -P" & QuoteArg(tboxPass.Text.Trim) & " -m250000"
+                bcp.StartInfo.Arguments = FromForm(Function() QuoteArg(tboxDB.Text.Trim) & "..TIGER_01 in """ & datafile & """ -c -t, -S" & QuoteArg(tboxServer.Text.Trim) & " -U" & QuoteArg(tboxUser.Text.Trim) & " -P" & QuoteArg(tboxPass.Text.Trim) & " -m250000")
                 bcp.StartInfo.CreateNoWindow = True
                 bcp.Start()
                 bcp.WaitForExit()
@@ -365,7 +378,7 @@ Public Class Main
                 Dim bcp As New System.Diagnostics.Process
                 bcp.StartInfo.UseShellExecute = True
                 bcp.StartInfo.FileName = vars("bcppath").Trim
-                bcp.StartInfo.Arguments = QuoteArg(tboxDB.Text.Trim) & "..FIPS55 in """ & datafile & """ -c -t, -S" & QuoteArg(tboxServer.Text.Trim) & " -U" & QuoteArg(tboxUser.Text.Trim) & " -P" & QuoteArg(tboxPass.Text.Trim) & " -m250000"
+                bcp.StartInfo.Arguments = FromForm(Function() QuoteArg(tboxDB.Text.Trim) & "..FIPS55 in """ & datafile & """ -c -t, -S" & QuoteArg(tboxServer.Text.Trim) & " -U" & QuoteArg(tboxUser.Text.Trim) & " -P" & QuoteArg(tboxPass.Text.Trim) & " -m250000")
                 bcp.StartInfo.CreateNoWindow = True
                 bcp.Start()
                 bcp.WaitForExit()
@@ -375,11 +388,10 @@ Public Class Main
             End If
         Catch ex As Exception
             MsgBox(ex.Message)
-            btnLoad.Enabled = True
-            Wizard1.NextEnabled = True
+        Finally
+            OnForm(Sub() btnLoad.Enabled = True)
+            OnForm(Sub() Wizard1.NextEnabled = True)
         End Try
-        btnLoad.Enabled = True
-        Wizard1.NextEnabled = True
     End Sub
 
 
@@ -398,13 +410,13 @@ Public Class Main
     ''' Indexes from indices.txt are built after the bulk load, as the LoadData page describes.
     ''' </summary>
     Private Sub idx()
-        Dim args As String = "-S" & QuoteArg(tboxServer.Text.Trim) & " -U" & QuoteArg(tboxUser.Text.Trim) & " -P" & QuoteArg(tboxPass.Text.Trim) & " -d" & QuoteArg(tboxDB.Text.Trim) & " -i""" & appdir & "indices.txt"""
+        Dim args As String = FromForm(Function() "-S" & QuoteArg(tboxServer.Text.Trim) & " -U" & QuoteArg(tboxUser.Text.Trim) & " -P" & QuoteArg(tboxPass.Text.Trim) & " -d" & QuoteArg(tboxDB.Text.Trim) & " -i""" & appdir & "indices.txt""")
         Dim idxProc As New System.Diagnostics.Process
-        idxProc.StartInfo.FileName = tboxBCP.Text.Replace("bcp.exe", "osql.exe")
+        idxProc.StartInfo.FileName = FromForm(Function() tboxBCP.Text.Replace("bcp.exe", "osql.exe"))
         idxProc.StartInfo.Arguments = args
         idxProc.Start()
         idxProc.WaitForExit()
-        Label2.Text = "Done"
+        OnForm(Sub() Label2.Text = "Done")
     End Sub
 
 #End Region
@@ -497,6 +509,7 @@ Public Class Main
                     finalzipcode = fraddl
                 ElseIf fraddl <> fraddr Then
                     lessThanAMile = True
+                    finalzipcode = fraddl
                 Else
                     finalzipcode = fraddl
 
@@ -509,6 +522,8 @@ Public Class Main
                     finalhral = zipright
                 ElseIf toaddl <> toaddr Then
                     lessThanAMile = True
+                    finaladdfrom = toaddl
+                    finalhral = zipright
                 Else
                     finaladdfrom = toaddl
                     finalhral = zipright
@@ -678,7 +693,7 @@ Public Class Main
         If Not TempFolder.EndsWith("\") Then
             TempFolder &= "\"
         End If
-        lblFIPSparse.Text = "Downloading FIPS Data"
+        OnForm(Sub() lblFIPSparse.Text = "Downloading FIPS Data")
         Try
             ' An existing fips.zip is reused. Download and extraction errors are only shown, and
             ' parsing still follows.
@@ -689,19 +704,26 @@ Public Class Main
         Catch ex As Exception
             MsgBox(ex.Message)
         End Try
-        lblFIPSparse.Text = "Extracting FIPS Data"
+        OnForm(Sub() lblFIPSparse.Text = "Extracting FIPS Data")
         Try
             Dim fz As New ICSharpCode.SharpZipLib.Zip.FastZip
             fz.ExtractZip(TempFolder & "fips.zip", TempFolder, "txt")
         Catch ex As Exception
             MsgBox(ex.Message)
         End Try
-        lblFIPSparse.Text = "Parsing FIPS Data"
+        OnForm(Sub() lblFIPSparse.Text = "Parsing FIPS Data")
         ' FileMode.Create truncates, so each run replaces the output.
         Dim fipsfs As New FileStream(TempFolder & "fips.txt", FileMode.Create)
         Dim fipsst As New StreamWriter(fipsfs)
         ' The input name is fixed and must match the text file extracted from fips.zip.
-        Dim fipsin As New StreamReader(New FileStream(TempFolder & "AllFIPS55_20050215.txt", FileMode.Open))
+        Dim fipsin As StreamReader
+        Try
+            fipsin = New StreamReader(New FileStream(TempFolder & "AllFIPS55_20050215.txt", FileMode.Open))
+        Catch ex As Exception
+            fipsst.Close()
+            MsgBox(ex.Message)
+            Exit Sub
+        End Try
         While fipsin.Peek <> -1
             Dim fipsline As String = fipsin.ReadLine
             Dim state_abbr As String = fipsline.Substring(0, 2).Trim
@@ -730,7 +752,7 @@ Public Class Main
         End While
         fipsin.Close()
         fipsst.Close()
-        lblFIPSparse.Text = "Done"
+        OnForm(Sub() lblFIPSparse.Text = "Done")
     End Sub
 
     Private Sub dbRadio_Enter(ByVal sender As Object, ByVal e As System.EventArgs) Handles dbRadio.Enter
