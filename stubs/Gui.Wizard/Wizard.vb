@@ -46,17 +46,13 @@ Public Class Wizard
         AddHandler btnCancel.Click, Sub() FindForm().Close()
     End Sub
 
-    ''' <summary>Enables the Next/Finish button; may be set from a worker thread.</summary>
+    ''' <summary>Enables the Next/Finish button.</summary>
     Public Property NextEnabled As Boolean
         Get
             Return btnNext.Enabled
         End Get
         Set(ByVal value As Boolean)
-            If InvokeRequired Then
-                Invoke(Sub() btnNext.Enabled = value)
-            Else
-                btnNext.Enabled = value
-            End If
+            btnNext.Enabled = value
         End Set
     End Property
 
