@@ -22,8 +22,8 @@ Public Class CensusTests
         Write("www.census.gov/geo/www/tiger/tiger2004se/tgr2004se.html", "<a href=""http://" & States & "AL/"">Alabama</a>" & vbLf & "<a href=""http://" & States & "DE/"">Delaware</a>")
         Write(States & "AL/index.html", "<a href=""tgr01001.zip""> <a href=""tgr01003.zip"">")
         Write(States & "DE/index.html", "<a href=""tgr10001.zip"">")
-        ' Differing ZIPs: two rows; kept: one row; not a type A record: dropped; differing address
-        ' ends: two rows; no ZIP: dropped.
+        ' Differing ZIPs: two rows; kept: one row; not a type A record: dropped; differing
+        ' counties: two rows; no ZIP: dropped.
         Zip(States & "AL/tgr01001.zip", "tgr01001.rt1", Rt1("Birch", "10003", "10004", "012", ""), Rt1("Main", "10001", "", "012", ""), Rt1("Elm", "10001", "", "012", "", "B"))
         Zip(States & "AL/tgr01003.zip", "tgr01003.rt1", Rt1("Oak", "10002", "10002", "001", "002"))
         Zip(States & "DE/tgr10001.zip", "tgr10001.rt1", Rt1("Pine", "", "", "012", ""))
@@ -64,9 +64,9 @@ Public Class CensusTests
     End Function
 
     ''' <summary>A type 1 record with the columns that clean() reads.</summary>
-    Private Shared Function Rt1(ByVal street As String, ByVal zipL As String, ByVal zipR As String, ByVal toL As String, ByVal toR As String, Optional ByVal kind As String = "A") As String
+    Private Shared Function Rt1(ByVal street As String, ByVal zipL As String, ByVal zipR As String, ByVal countyL As String, ByVal countyR As String, Optional ByVal kind As String = "A") As String
         Return Fixed(228, 5, "1234567890", 17, "N", 19, street, 49, "St", 53, "01", 55, kind & "41", 58, "+40123456", 69, "-73987654",
-                     106, zipL, 111, zipR, 130, "1234", 134, toL, 137, toR, 160, "00061", 165, "00063",
+                     106, zipL, 111, zipR, 130, "1234", 134, countyL, 137, countyR, 160, "00061", 165, "00063",
                      190, "+40100000", 200, "-73900000", 209, "+40200000", 219, "-73800000")
     End Function
 

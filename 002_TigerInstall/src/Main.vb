@@ -446,97 +446,97 @@ Public Class Main
             If line.Substring(55, 1) = "A" _
             And line.Substring(19, 30).Trim <> "" _
             And (line.Substring(58, 11) & line.Substring(80, 11)).Trim <> "" Then
-                Dim lessThanAMile As Boolean = False
-                Dim fraddl As String = line.Substring(106, 5).Trim
-                Dim fraddr As String = line.Substring(111, 5).Trim
-                ' Assigning 0 stores the string "0". Later tests such as fraddl = 0 convert the
+                Dim sidesDiffer As Boolean = False
+                Dim zipleft As String = line.Substring(106, 5).Trim
+                Dim zipright As String = line.Substring(111, 5).Trim
+                ' Assigning 0 stores the string "0". Later tests such as zipleft = 0 convert the
                 ' string to a number, so these fields must be blank or numeric, or the comparison
                 ' throws.
-                If fraddl = "" Then fraddl = 0
-                If fraddr = "" Then fraddr = 0
-                Dim toaddl As String = line.Substring(134, 3).Trim
-                Dim toaddr As String = line.Substring(137, 3).Trim
-                If toaddl = "" Then toaddl = 0
-                If toaddr = "" Then toaddr = 0
-                Dim zipright As String = line.Substring(130, 2).Trim
-                Dim zipleft As String = line.Substring(132, 2).Trim
-                Dim statefull As String = line.Substring(5, 10).Trim
-                Dim tlid As String = line.Substring(55, 3).Trim
+                If zipleft = "" Then zipleft = 0
+                If zipright = "" Then zipright = 0
+                Dim countyleft As String = line.Substring(134, 3).Trim
+                Dim countyright As String = line.Substring(137, 3).Trim
+                If countyleft = "" Then countyleft = 0
+                If countyright = "" Then countyright = 0
+                Dim stateleft As String = line.Substring(130, 2).Trim
+                Dim stateright As String = line.Substring(132, 2).Trim
+                Dim tlid As String = line.Substring(5, 10).Trim
+                Dim cfcc As String = line.Substring(55, 3).Trim
                 Dim direction As String = line.Substring(17, 2).Trim
                 Dim street As String = line.Substring(19, 30).Trim
                 Dim roadtype As String = line.Substring(49, 4).Trim
-                Dim fips As String = line.Substring(53, 2).Trim
-                Dim latitude1 As String = line.Substring(58, 11).Trim.Replace("-", "")
-                Dim latitude2 As String = line.Substring(80, 11).Trim.Replace("-", "")
-                Dim longitidue1 As String = line.Substring(69, 11).Trim.Replace("-", "")
-                Dim longitude2 As String = line.Substring(91, 11).Trim.Replace("-", "")
-                ' An empty latitude zeroes its paired longitude too, so range always holds four
+                Dim directionsuffix As String = line.Substring(53, 2).Trim
+                Dim fraddl As String = line.Substring(58, 11).Trim.Replace("-", "")
+                Dim fraddr As String = line.Substring(80, 11).Trim.Replace("-", "")
+                Dim toaddl As String = line.Substring(69, 11).Trim.Replace("-", "")
+                Dim toaddr As String = line.Substring(91, 11).Trim.Replace("-", "")
+                ' An empty start address zeroes its end address too, so range always holds four
                 ' comma-separated values.
-                If latitude1 = "" Then
-                    latitude1 = 0
-                    longitidue1 = 0
+                If fraddl = "" Then
+                    fraddl = 0
+                    toaddl = 0
                 End If
-                If latitude2 = "" Then
-                    latitude2 = 0
-                    longitude2 = 0
+                If fraddr = "" Then
+                    fraddr = 0
+                    toaddr = 0
                 End If
-                Dim cty1 As String = line.Substring(160, 5).Trim
-                Dim cty2 As String = line.Substring(165, 5).Trim
-                If cty1 = "" Then cty1 = 0
-                If cty2 = "" Then cty2 = 0
-                Dim countyfips As String
-                ' Numeric comparison: countyfips takes cty2 only when cty1 is blank or zero.
-                If cty1 = 0 Then
-                    countyfips = cty2
+                Dim placeleft As String = line.Substring(160, 5).Trim
+                Dim placeright As String = line.Substring(165, 5).Trim
+                If placeleft = "" Then placeleft = 0
+                If placeright = "" Then placeright = 0
+                Dim placefips As String
+                ' Numeric comparison: placefips takes placeright only when placeleft is blank or zero.
+                If placeleft = 0 Then
+                    placefips = placeright
                 Else
-                    countyfips = cty1
+                    placefips = placeleft
                 End If
 
-                Dim finaladdfrom As String
+                Dim finalcounty As String
                 Dim finalzipcode As String
-                Dim finalhral As String
+                Dim finalstate As String
 
 
                 ' Plus signs are removed; minus signs stay.
-                Dim arealat As String = line.Substring(190, 10).Trim.Replace("+", "")
-                Dim arealong As String = line.Substring(200, 9).Trim.Replace("+", "")
-                Dim areahr1 As String = line.Substring(209, 10).Trim.Replace("+", "")
-                Dim areahr2 As String = line.Substring(219, 9).Trim.Replace("+", "")
+                Dim frlong As String = line.Substring(190, 10).Trim.Replace("+", "")
+                Dim frlat As String = line.Substring(200, 9).Trim.Replace("+", "")
+                Dim tolong As String = line.Substring(209, 10).Trim.Replace("+", "")
+                Dim tolat As String = line.Substring(219, 9).Trim.Replace("+", "")
 
-                If fraddl = 0 Then
-                    finalzipcode = fraddr
-                ElseIf fraddr = 0 Then
-                    finalzipcode = fraddl
-                ElseIf fraddl <> fraddr Then
-                    lessThanAMile = True
-                    finalzipcode = fraddl
+                If zipleft = 0 Then
+                    finalzipcode = zipright
+                ElseIf zipright = 0 Then
+                    finalzipcode = zipleft
+                ElseIf zipleft <> zipright Then
+                    sidesDiffer = True
+                    finalzipcode = zipleft
                 Else
-                    finalzipcode = fraddl
+                    finalzipcode = zipleft
 
                 End If
-                If toaddl = 0 Then
-                    finaladdfrom = toaddr
-                    finalhral = zipleft
-                ElseIf toaddr = 0 Then
-                    finaladdfrom = toaddl
-                    finalhral = zipright
-                ElseIf toaddl <> toaddr Then
-                    lessThanAMile = True
-                    finaladdfrom = toaddl
-                    finalhral = zipright
+                If countyleft = 0 Then
+                    finalcounty = countyright
+                    finalstate = stateright
+                ElseIf countyright = 0 Then
+                    finalcounty = countyleft
+                    finalstate = stateleft
+                ElseIf countyleft <> countyright Then
+                    sidesDiffer = True
+                    finalcounty = countyleft
+                    finalstate = stateleft
                 Else
-                    finaladdfrom = toaddl
-                    finalhral = zipright
+                    finalcounty = countyleft
+                    finalstate = stateleft
                 End If
                 ' Keeps only digits and commas, so signs, points and spaces vanish. Example:
-                ' +40123456 and 73987654 with an empty second point give 40123456,73987654,0,0.
-                Dim range As String = System.Text.RegularExpressions.Regex.Replace(latitude1 & "," & longitidue1 & "," & latitude2 & "," & longitude2, "[^\d,]", "")
+                ' +40123456 and 73987654 with an empty right side give 40123456,73987654,0,0.
+                Dim range As String = System.Text.RegularExpressions.Regex.Replace(fraddl & "," & toaddl & "," & fraddr & "," & toaddr, "[^\d,]", "")
                 Dim writez As String
                 Dim writez2 As String
                 ' Requiring five characters keeps the Substring(0, 3) calls below in range.
-                If lessThanAMile And finalzipcode <> 0 And Len(fraddl) = 5 And Len(fraddr) = 5 Then
-                    writez = String.Format("{0},{1},{2},{3},{4},{5},{6},{7},""{8}"",""{9}"",""{10}"",""{11}"",{12},{13},{14},""{15}""", statefull, arealat, arealong, areahr1, areahr2, range, fraddl, fraddl.Substring(0, 3), street, roadtype, direction, fips, zipright, toaddl, cty1, tlid)
-                    writez2 = String.Format("{0},{1},{2},{3},{4},{5},{6},{7},""{8}"",""{9}"",""{10}"",""{11}"",{12},{13},{14},""{15}""", statefull, arealat, arealong, areahr1, areahr2, range, fraddr, fraddr.Substring(0, 3), street, roadtype, direction, fips, zipleft, toaddr, cty2, tlid)
+                If sidesDiffer And finalzipcode <> 0 And Len(zipleft) = 5 And Len(zipright) = 5 Then
+                    writez = String.Format("{0},{1},{2},{3},{4},{5},{6},{7},""{8}"",""{9}"",""{10}"",""{11}"",{12},{13},{14},""{15}""", tlid, frlong, frlat, tolong, tolat, range, zipleft, zipleft.Substring(0, 3), street, roadtype, direction, directionsuffix, stateleft, countyleft, placeleft, cfcc)
+                    writez2 = String.Format("{0},{1},{2},{3},{4},{5},{6},{7},""{8}"",""{9}"",""{10}"",""{11}"",{12},{13},{14},""{15}""", tlid, frlong, frlat, tolong, tolat, range, zipright, zipright.Substring(0, 3), street, roadtype, direction, directionsuffix, stateright, countyright, placeright, cfcc)
                     ' bcp in -c mode with -t, splits on commas and keeps quote characters as data,
                     ' so the SQL Server output drops them. Any other dbType, including an unset
                     ' one, keeps the quotes.
@@ -547,7 +547,7 @@ Public Class Main
                     o.WriteLine(writez)
                     o.WriteLine(writez2)
                 ElseIf finalzipcode <> 0 And Len(finalzipcode) = 5 Then
-                    writez = String.Format("{0},{1},{2},{3},{4},{5},{6},{7},""{8}"",""{9}"",""{10}"",""{11}"",{12},{13},{14},""{15}""", statefull, arealat, arealong, areahr1, areahr2, range, finalzipcode, finalzipcode.Substring(0, 3), street, roadtype, direction, fips, finalhral, finaladdfrom, countyfips, tlid)
+                    writez = String.Format("{0},{1},{2},{3},{4},{5},{6},{7},""{8}"",""{9}"",""{10}"",""{11}"",{12},{13},{14},""{15}""", tlid, frlong, frlat, tolong, tolat, range, finalzipcode, finalzipcode.Substring(0, 3), street, roadtype, direction, directionsuffix, finalstate, finalcounty, placefips, cfcc)
                     If dbType = "sql" Then
                         writez = writez.Replace("""", "")
                     End If
