@@ -727,8 +727,8 @@ Public Class Main
         While fipsin.Peek <> -1
             Dim fipsline As String = fipsin.ReadLine
             Dim state_abbr As String = fipsline.Substring(0, 2).Trim
-            Dim state_fips As String = fipsline.Substring(2, 5).Trim
-            Dim county_fips As String = fipsline.Substring(7, 2).Trim
+            Dim place_fips As String = fipsline.Substring(2, 5).Trim
+            Dim state_fips As String = fipsline.Substring(7, 2).Trim
             Dim class_code As String = fipsline.Substring(13, 2).Trim
             Dim placeName As String = fipsline.Substring(15, 52).Trim
             Dim fips_status As String = fipsline.Substring(67, 3).Trim
@@ -741,7 +741,7 @@ Public Class Main
 
             ' Places without a ZIP code are not written.
             If zip_code1 <> "" Then
-                Dim writez As String = String.Format("{0},{1},""{2}"",""{3}"",""{4}"",{5},""{6}"",{7},{8}", state_abbr, state_fips, county_fips, class_code, placeName, fips_status, last_update, zip_code1, zipsort)
+                Dim writez As String = String.Format("{0},{1},""{2}"",""{3}"",""{4}"",{5},""{6}"",{7},{8}", state_abbr, place_fips, state_fips, class_code, placeName, fips_status, last_update, zip_code1, zipsort)
                 If dbType = "sql" Then
                     writez = writez.Replace("""", "")
                     fipsst.WriteLine(writez)
