@@ -93,7 +93,6 @@ Public Class Main
             OnForm(Sub() lblState.Text = "Gathering Download Locations")
             Dim bytes() As Byte
 
-            Dim ct As Decimal = 0
             ' Captures each state page URL and its two-letter abbreviation. The abbreviation names
             ' the subfolder that receives that state's zips.
             Dim rxStr As String = "<a href=""(?'url'http://www2.census.gov/geo/tiger/tiger2004se/(?'abbr'[A-Z]{2})/)"">(?'state'[\w \.]+)</a>"
@@ -698,8 +697,8 @@ Public Class Main
             ' An existing fips.zip is reused. Download and extraction errors are only shown, and
             ' parsing still follows.
             If Not File.Exists(TempFolder & "fips.zip") Then
-                Dim y As New System.Net.WebClient
-                y.DownloadFile("http://geonames.usgs.gov/fips55/All_fips55.zip", TempFolder & "fips.zip")
+                Dim fipsclient As New System.Net.WebClient
+                fipsclient.DownloadFile("http://geonames.usgs.gov/fips55/All_fips55.zip", TempFolder & "fips.zip")
             End If
         Catch ex As Exception
             MsgBox(ex.Message)
