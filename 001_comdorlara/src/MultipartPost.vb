@@ -69,17 +69,17 @@ Public Class MultipartPost
         length = NonFileBytes.Length + boundaryBytes.Length
         progress = 0
 
-        Dim extraStuff = New Byte(files.Count - 1, 0)() {}
+        Dim fileheadBytes = New Byte(files.Count - 1, 0)() {}
 
         Dim filehead = ""
         For i = 0 To files.Count - 1
             ' Files after the first need a leading CRLF to end the previous file's content. The
             ' first file follows the field block, which already ends in CRLF.
             filehead = If(i > 0, ControlChars.CrLf, "") + "--" + boundary + ControlChars.CrLf + "Content-Disposition: form-data; name=""" + files.GetKey(i) + """; filename=""" + files(i) + """" + ControlChars.CrLf
-            filehead += "Content-Type: " + "application/octet-stream" + ControlChars.CrLf + ControlChars.CrLf
+            filehead += "Content-Type: " + DefaultUploadFileContentType + ControlChars.CrLf + ControlChars.CrLf
 
-            extraStuff(i, 0) = Encoding.UTF8.GetBytes(filehead)
-            length += extraStuff(i, 0).Length
+            fileheadBytes(i, 0) = Encoding.UTF8.GetBytes(filehead)
+            length += fileheadBytes(i, 0).Length
         Next
 
         ' Files are opened before the request so their sizes count toward length. CInt throws
@@ -91,7 +91,7 @@ Public Class MultipartPost
         Next
 
         Dim request As HttpWebRequest = DirectCast(WebRequest.Create(URL), HttpWebRequest)
-        request.ContentType = "multipart/form-data; boundary=" + boundary
+        request.ContentType = UploadFileContentType + "; boundary=" + boundary
         request.Method = "POST"
         ' Set before writing, so the body written below must match this count exactly.
         request.ContentLength = length
@@ -103,8 +103,8 @@ Public Class MultipartPost
 
         For i = 0 To files.Count - 1
             'Add first bit per file
-            requestStream.Write(extraStuff(i, 0), 0, extraStuff(i, 0).Length)
-            progress += extraStuff(i, 0).Length
+            requestStream.Write(fileheadBytes(i, 0), 0, fileheadBytes(i, 0).Length)
+            progress += fileheadBytes(i, 0).Length
 
             'Add file contents
             Dim buffer As Byte() = New Byte(CInt(Math.Min(DefaultCopyBufferLength, length))) {}
@@ -149,15 +149,15 @@ Public Class MultipartPost
         length = NonFileBytes.Length + boundaryBytes.Length
         progress = 0
 
-        Dim extraStuff = New Byte(files.Count - 1, 0)() {}
+        Dim fileheadBytes = New Byte(files.Count - 1, 0)() {}
 
         Dim filehead = ""
         For i = 0 To files.Count - 1
             filehead = If(i > 0, ControlChars.CrLf, "") + "--" + boundary + ControlChars.CrLf + "Content-Disposition: form-data; name=""" + files.GetKey(i) + """; filename=""" + files(i) + """" + ControlChars.CrLf
-            filehead += "Content-Type: " + "application/octet-stream" + ControlChars.CrLf + ControlChars.CrLf
+            filehead += "Content-Type: " + DefaultUploadFileContentType + ControlChars.CrLf + ControlChars.CrLf
 
-            extraStuff(i, 0) = Encoding.UTF8.GetBytes(filehead)
-            length += extraStuff(i, 0).Length
+            fileheadBytes(i, 0) = Encoding.UTF8.GetBytes(filehead)
+            length += fileheadBytes(i, 0).Length
         Next
 
         Dim FileStreams = New FileStream(files.Count - 1) {}
@@ -167,7 +167,7 @@ Public Class MultipartPost
         Next
 
         Dim request As HttpWebRequest = DirectCast(WebRequest.Create(URL), HttpWebRequest)
-        request.ContentType = "multipart/form-data; boundary=" + boundary
+        request.ContentType = UploadFileContentType + "; boundary=" + boundary
         request.Method = "POST"
         request.ContentLength = length
         Dim requestStream As Stream = request.GetRequestStream()
@@ -178,8 +178,8 @@ Public Class MultipartPost
 
         For i = 0 To files.Count - 1
             'Add first bit per file
-            requestStream.Write(extraStuff(i, 0), 0, extraStuff(i, 0).Length)
-            progress += extraStuff(i, 0).Length
+            requestStream.Write(fileheadBytes(i, 0), 0, fileheadBytes(i, 0).Length)
+            progress += fileheadBytes(i, 0).Length
 
             'Add file contents
             Dim buffer As Byte() = New Byte(CInt(Math.Min(DefaultCopyBufferLength, length))) {}
@@ -200,8 +200,7 @@ Public Class MultipartPost
         progress += boundaryBytes.Length
         send_prog()
         requestStream.Close()
-        Dim response As WebResponse = request.GetResponse()
-        Return response
+        Return request.GetResponse()
 
 
     End Function
